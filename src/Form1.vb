@@ -110,13 +110,13 @@ Public Class Form1
             Dim isoks As WebResponse = isok.GetResponse()
             totalLenght = isoks.ContentLength
             If totalLenght <= 0 Then
-                Me.Invoke(New EventHandler(AddressOf ListViewRef), RowIndex & "|失败")
+                Me.Invoke(New EventHandler(AddressOf ListViewRef), RowIndex & "|失败", EventArgs.Empty)
                 DownUpdateFile = False
                 Exit Function
             End If
             Dim downloaded As Double = 0
-            Me.Invoke(New EventHandler(AddressOf ProgressBarRef), 0)
-            Me.Invoke(New EventHandler(AddressOf ProgressBarMax), CInt(totalLenght))
+            Me.Invoke(New EventHandler(AddressOf ProgressBarRef), 0, EventArgs.Empty)
+            Me.Invoke(New EventHandler(AddressOf ProgressBarMax), CInt(totalLenght), EventArgs.Empty)
             Dim r As Stream = isoks.GetResponseStream
             Dim buff As StreamReader = New StreamReader(r)
             Dim b(totalLenght - 1) As Byte
@@ -131,12 +131,12 @@ Public Class Form1
                 total += k
                 sf -= k
                 downloaded += k
-                Me.Invoke(New EventHandler(AddressOf ProgressBarRef), downloaded)
+                Me.Invoke(New EventHandler(AddressOf ProgressBarRef), downloaded, EventArgs.Empty)
                 Dim receive As Single = total / 1024
                 Dim all As Single = b.Length / 1024
                 Dim i_prog As Integer = Convert.ToInt32(receive / all * 100)
                 ProgressBar1.Value = Convert.ToInt32(ProgressBar1.Maximum * (receive / all))
-                Me.Invoke(New EventHandler(AddressOf ListViewRef), RowIndex & "|" & i_prog.ToString & "%")
+                Me.Invoke(New EventHandler(AddressOf ListViewRef), RowIndex & "|" & i_prog.ToString & "%", EventArgs.Empty)
             End While
             FileStr = FileStr.Replace("/", "\")
             CreateDirtory(TempPath & FileStr)
@@ -146,7 +146,7 @@ Public Class Form1
             buff.Close()
             objFSt.Close()
         Catch ex As System.Net.WebException
-            Me.Invoke(New EventHandler(AddressOf ListViewRef), RowIndex & "|" & ex.Message)
+            Me.Invoke(New EventHandler(AddressOf ListViewRef), RowIndex & "|" & ex.Message, EventArgs.Empty)
             DownUpdateFile = False
         End Try
     End Function
@@ -217,10 +217,10 @@ Public Class Form1
                     j = j + 1
                 End If
                 ProgressBar1.Value = Convert.ToInt32(ProgressBar1.Maximum * (j / 100.0))
-                Me.Invoke(New EventHandler(AddressOf ListViewRef), 1 & "|" & Convert.ToInt32(j / 100.0 * 100).ToString & "%")
+                Me.Invoke(New EventHandler(AddressOf ListViewRef), 1 & "|" & Convert.ToInt32(j / 100.0 * 100).ToString & "%", EventArgs.Empty)
                 If ProcessPidOnly("Winrar") = "" Then '为空 说明进程已结束
                     ProgressBar1.Value = Convert.ToInt32(ProgressBar1.Maximum * (1.0))
-                    Me.Invoke(New EventHandler(AddressOf ListViewRef), 1 & "|" & Convert.ToInt32(100.0).ToString & "%")
+                    Me.Invoke(New EventHandler(AddressOf ListViewRef), 1 & "|" & Convert.ToInt32(100.0).ToString & "%", EventArgs.Empty)
                     Exit While
                 End If
 
@@ -657,9 +657,9 @@ Public Class Form1
                     ba = False
                 End If
             End If
-            Me.Invoke(New EventHandler(AddressOf UpdateComplete))
+            Me.Invoke(New EventHandler(AddressOf UpdateComplete), Me, EventArgs.Empty)
             GC.Collect()
-            Diagnostics.Process.GetCurrentProcess().MinWorkingSet = New IntPtr(5)
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then Diagnostics.Process.GetCurrentProcess().MinWorkingSet = New IntPtr(5)
         Catch ex As Exception
             Me.Invoke(Sub()
                           DevExpress.XtraEditors.XtraMessageBox.Show(ex.ToString, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)

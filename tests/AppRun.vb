@@ -19,6 +19,7 @@ Public Class AppRun
             .WorkingDirectory = Dir, .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}
         info.EnvironmentVariables("Temp") = Temp
         info.EnvironmentVariables("MONO_IOMAP") = "all"
+        info.EnvironmentVariables("PATH") = Path.Combine(Site.Stubs, "bin", "path") & ":" & Environment.GetEnvironmentVariable("PATH")
         Proc = Process.Start(info)
     End Sub
 
@@ -34,17 +35,19 @@ Public Class AppRun
         Return state
     End Function
 
-    Public Shared Function Xdotool(args As String) As String
-        Dim p = Process.Start(New ProcessStartInfo("bash", "-c '" & args & "'") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+    Public Shared Function Bash(command As String) As String
+        Dim p = Process.Start(New ProcessStartInfo("bash") With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
+        p.StandardInput.Write(command)
+        p.StandardInput.Close()
         Dim output = p.StandardOutput.ReadToEnd()
         p.WaitForExit()
         Return output
     End Function
 
-    ' The id of the visible window with this name, waiting up to 30 seconds; Nothing if none shows.
-    Public Function Window(name As String) As String
-        For i = 1 To 150
-            For Each line In Xdotool("for w in $(xdotool search --onlyvisible --name .); do echo $w $(xdotool getwindowname $w | tr ""\n"" ""|""); done").Split(ChrW(10))
+    ' The id of the visible window with this name, waiting up to the seconds given; Nothing if none shows.
+    Public Function Window(name As String, Optional seconds As Integer = 30) As String
+        For i = 0 To seconds * 5
+            For Each line In Bash("for w in $(xdotool search --onlyvisible --name .); do echo $w $(xdotool getwindowname $w | tr -d '\r' | tr '\n' '|'); done 2>/dev/null").Split(ChrW(10))
                 If line.Substring(line.IndexOf(" ") + 1).TrimEnd("|"c) = name Then Return line.Split(" "c)(0)
             Next
             Threading.Thread.Sleep(200)
@@ -55,7 +58,7 @@ Public Class AppRun
     Public Sub Click(name As String)
         Dim id = Window(name)
         Assert.True(id IsNot Nothing, "no window " & name)
-        Xdotool("xdotool mousemove --window " & id & " 5 5 click 1")
+        Bash("xdotool mousemove --window " & id & " 5 5 click 1")
     End Sub
 
     Public Function Ended() As Boolean

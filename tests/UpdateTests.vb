@@ -1,0 +1,53 @@
+Public Class UpdateTests
+    Private Const Prompt As String = "检测到新版本，是否更新？|更新内容：|1.新的示例程序|2.新增说明文件"
+
+    ' Starts the program in automatic mode, agrees to the update and waits until 完成 is enabled.
+    Private Shared Sub UpdateAutomatically(run As AppRun)
+        run.Start()
+        Assert.NotNull(run.Window(Prompt))
+        run.Click("确定")
+        Assert.Equal("True 完成", run.WaitFor("Button3", Function(s) s.StartsWith("True")))
+    End Sub
+
+    Private Shared Sub AssertInstalled(run As AppRun)
+        Assert.Contains("下载成功，开始安装...!|安装成功!|", run.WaitFor("TextBox1", Function(s) True))
+        Assert.Equal("安装包下载 100%|安装包解压 100%", run.WaitFor("ListView1", Function(s) True))
+        Assert.Equal("SysaRexDemoApp.exe|notes.txt", run.WaitFor("ListView2", Function(s) True))
+        Assert.True(File.Exists(Path.Combine(run.Dir, "SysaRexDemoApp.exe")))
+        Assert.True(File.Exists(Path.Combine(run.Dir, "data", "notes.txt")))
+        Assert.Contains("<Version>2.0.0.0</Version>", File.ReadAllText(Path.Combine(run.Dir, "UpFileList.xml")))
+    End Sub
+
+    <Fact>
+    Public Sub AutomaticUpdateInstallsNewVersion()
+        Using site As New Site(), run As New AppRun(site.Installed())
+            UpdateAutomatically(run)
+            AssertInstalled(run)
+            Assert.Null(run.Window("提示", 2))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ManualUpdateRunsThroughNextButton()
+        Using site As New Site(), run As New AppRun(site.Installed())
+            run.Start("manual")
+            run.Click("确定")
+            Assert.EndsWith("请点击下一步开始更新......!|", run.WaitFor("TextBox1", Function(s) s.EndsWith("!|")))
+            run.Click("下一步")
+            Assert.Equal("True 完成", run.WaitFor("Button3", Function(s) s.StartsWith("True")))
+            AssertInstalled(run)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FinishStartsUpdatedProgramAndEnds()
+        Using site As New Site(), run As New AppRun(site.Installed())
+            UpdateAutomatically(run)
+            run.Click("完成")
+            run.Click("Yes")
+            Assert.True(run.Ended())
+            Assert.NotNull(run.Window("SysaRexDemoApp"))
+            run.Click("OK")
+        End Using
+    End Sub
+End Class
