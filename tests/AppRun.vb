@@ -35,6 +35,10 @@ Public Class AppRun
         Return state
     End Function
 
+    Public Sub CloseWindow()
+        Proc.StandardInput.WriteLine("Close")
+    End Sub
+
     Public Shared Function Bash(command As String) As String
         Dim p = Process.Start(New ProcessStartInfo("bash") With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
         p.StandardInput.Write(command)

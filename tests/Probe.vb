@@ -1,6 +1,7 @@
 ' Test helper: the test project is also a program. Copied beside SysaRex.exe and started there, it runs
 ' SysaRex in its own process through SysaRex's own entry point, and answers each control name read on
-' standard input with that control of the main window: a ListView's rows, or any other's Enabled and Text.
+' standard input with that control of the main window: a ListView's rows, or any other's Enabled and Text;
+' "Close" closes the main window as its close box does.
 Module Probe
     <STAThread>
     Sub Main(args As String())
@@ -13,7 +14,11 @@ Module Probe
         Dim name As String = Console.ReadLine()
         Do While name IsNot Nothing
             Dim form As Form = Application.OpenForms("Form1")
-            Console.WriteLine(If(form Is Nothing, "", CStr(form.Invoke(Function() Describe(form.Controls.Find(name, True)(0))))))
+            If name = "Close" Then
+                form.BeginInvoke(New MethodInvoker(AddressOf form.Close))
+            Else
+                Console.WriteLine(If(form Is Nothing, "", CStr(form.Invoke(Function() Describe(form.Controls.Find(name, True)(0))))))
+            End If
             name = Console.ReadLine()
         Loop
     End Sub

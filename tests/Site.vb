@@ -16,10 +16,7 @@ Public Class Site
         For Each f In Directory.GetFiles(Path.Combine(Stubs, "bin", "site"))
             File.Copy(f, Path.Combine(Dir, Path.GetFileName(f)))
         Next
-        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        listener.Start()
-        Port = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
-        listener.Stop()
+        Port = FreePort()
         Server = Process.Start(New ProcessStartInfo("python3", "-m http.server " & Port & " --bind 127.0.0.1 --directory " & Dir) With {.UseShellExecute = False, .RedirectStandardError = True})
         For i = 1 To 50
             Try
@@ -32,9 +29,16 @@ Public Class Site
         Next
     End Sub
 
-    ' The example's installed UpFileList.xml (an older version), pointed at this site.
-    Public Function Installed() As String
-        Return File.ReadAllText(Path.Combine(Stubs, "example", "UpFileList.xml")).Replace(":8765/", ":" & Port & "/")
+    Public Shared Function FreePort() As Integer
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        FreePort = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+        listener.Stop()
+    End Function
+
+    ' The example's installed UpFileList.xml (an older version), pointed at port of 127.0.0.1.
+    Public Shared Function Installed(port As Integer) As String
+        Return File.ReadAllText(Path.Combine(Stubs, "example", "UpFileList.xml")).Replace(":8765/", ":" & port & "/")
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -9,6 +9,14 @@ Public Class UpdateTests
         Assert.Equal("True 完成", run.WaitFor("Button3", Function(s) s.StartsWith("True")))
     End Sub
 
+    ' Starts the program in manual mode, agrees to the update and clicks 下一步 when it asks for it.
+    Private Shared Sub StartManualUpdate(run As AppRun)
+        run.Start("manual")
+        run.Click("确定")
+        Assert.EndsWith("请点击下一步开始更新......!|", run.WaitFor("TextBox1", Function(s) s.EndsWith("!|")))
+        run.Click("下一步")
+    End Sub
+
     Private Shared Sub AssertInstalled(run As AppRun)
         Assert.Contains("下载成功，开始安装...!|安装成功!|", run.WaitFor("TextBox1", Function(s) True))
         Assert.Equal("安装包下载 100%|安装包解压 100%", run.WaitFor("ListView1", Function(s) True))
@@ -20,7 +28,7 @@ Public Class UpdateTests
 
     <Fact>
     Public Sub AutomaticUpdateInstallsNewVersion()
-        Using site As New Site(), run As New AppRun(site.Installed())
+        Using site As New Site(), run As New AppRun(Site.Installed(site.Port))
             UpdateAutomatically(run)
             AssertInstalled(run)
             Assert.Null(run.Window("提示", 2))
@@ -29,19 +37,30 @@ Public Class UpdateTests
 
     <Fact>
     Public Sub ManualUpdateRunsThroughNextButton()
-        Using site As New Site(), run As New AppRun(site.Installed())
-            run.Start("manual")
-            run.Click("确定")
-            Assert.EndsWith("请点击下一步开始更新......!|", run.WaitFor("TextBox1", Function(s) s.EndsWith("!|")))
-            run.Click("下一步")
+        Using site As New Site(), run As New AppRun(Site.Installed(site.Port))
+            StartManualUpdate(run)
             Assert.Equal("True 完成", run.WaitFor("Button3", Function(s) s.StartsWith("True")))
             AssertInstalled(run)
         End Using
     End Sub
 
     <Fact>
+    Public Sub ManualUpdateReportsBrokenPackage()
+        Using site As New Site(), run As New AppRun(Site.Installed(site.Port))
+            File.Delete(Path.Combine(site.Dir, "App.rar"))
+            StartManualUpdate(run)
+            Assert.EndsWith("下载文件失败!|", run.WaitFor("TextBox1", Function(s) s.Contains("失败")))
+        End Using
+        Using site As New Site(), run As New AppRun(Site.Installed(site.Port))
+            File.WriteAllText(Path.Combine(site.Dir, "App.rar"), "no archive")
+            StartManualUpdate(run)
+            Assert.EndsWith("安装包解压文件丢失...!|安装失败!|", run.WaitFor("TextBox1", Function(s) s.Contains("失败")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FinishStartsUpdatedProgramAndEnds()
-        Using site As New Site(), run As New AppRun(site.Installed())
+        Using site As New Site(), run As New AppRun(Site.Installed(site.Port))
             UpdateAutomatically(run)
             run.Click("完成")
             run.Click("Yes")
