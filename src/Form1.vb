@@ -43,7 +43,7 @@ Public Class Form1
         Try
             Dim ps As Process() = Process.GetProcesses
             For Each p As Process In ps
-                If p.ProcessName.Contains(s.Replace(".exe", "")) Then
+                If p.ProcessName = s.Replace(".exe", "") Then
                     p.Kill()
                 End If
             Next
@@ -110,6 +110,7 @@ Public Class Form1
             Dim isoks As WebResponse = isok.GetResponse()
             totalLenght = isoks.ContentLength
             If totalLenght <= 0 Then
+                isoks.Close()
                 Me.Invoke(New EventHandler(AddressOf ListViewRef), RowIndex & "|失败", EventArgs.Empty)
                 DownUpdateFile = False
                 Exit Function
@@ -135,7 +136,7 @@ Public Class Form1
                 Dim receive As Single = total / 1024
                 Dim all As Single = b.Length / 1024
                 Dim i_prog As Integer = Convert.ToInt32(receive / all * 100)
-                ProgressBar1.Value = Convert.ToInt32(ProgressBar1.Maximum * (receive / all))
+                Me.Invoke(New EventHandler(AddressOf ProgressBarRef), Convert.ToInt32(ProgressBar1.Maximum * (receive / all)), EventArgs.Empty)
                 Me.Invoke(New EventHandler(AddressOf ListViewRef), RowIndex & "|" & i_prog.ToString & "%", EventArgs.Empty)
             End While
             FileStr = FileStr.Replace("/", "\")
@@ -210,20 +211,20 @@ Public Class Form1
                 TextBox1.Text = TextBox1.Text & "安装包丢失...!" & vbCrLf
                 Exit Sub
             End If
-            Dim sj As Integer = Shell("C:\Program Files\WinRar\Winrar.exe -ibck X " & Chr(34) & sourcePath & Chr(34) & " " & objPath, AppWinStyle.Hide)
+            Dim sj As Integer = Shell("C:\Program Files\WinRar\Winrar.exe -ibck X " & Chr(34) & sourcePath & Chr(34) & " " & Chr(34) & objPath & Chr(34), AppWinStyle.Hide)
+            Dim j As Integer = 0
             While sj > 0
-                Dim j As Integer = 0
                 If j < 99 Then
                     j = j + 1
                 End If
                 ProgressBar1.Value = Convert.ToInt32(ProgressBar1.Maximum * (j / 100.0))
                 Me.Invoke(New EventHandler(AddressOf ListViewRef), 1 & "|" & Convert.ToInt32(j / 100.0 * 100).ToString & "%", EventArgs.Empty)
-                If ProcessPidOnly("Winrar") = "" Then '为空 说明进程已结束
+                If Array.IndexOf(Split(ProcessPidOnly("Winrar"), ";"), sj.ToString) < 0 Then '不含本次解压的进程 说明进程已结束
                     ProgressBar1.Value = Convert.ToInt32(ProgressBar1.Maximum * (1.0))
                     Me.Invoke(New EventHandler(AddressOf ListViewRef), 1 & "|" & Convert.ToInt32(100.0).ToString & "%", EventArgs.Empty)
                     Exit While
                 End If
-
+                Thread.Sleep(100)
 
             End While
 
@@ -308,6 +309,7 @@ Public Class Form1
             Dim str1_array(), str2_array() As String
             str1_array = Split(str1, ".")
             str2_array = Split(str2, ".")
+            ReDim Preserve str1_array(3), str2_array(3)
             If Val(str1_array(0)) > Val(str2_array(0)) Then
                 r = True
             ElseIf Val(str1_array(0)) < Val(str2_array(0)) Then
@@ -609,12 +611,14 @@ Public Class Form1
                           tm.ShowDialog()
                       End Sub)
             If tm.CheckOK Then
-                lvitem(0) = "安装包下载"
-                lvitem(1) = ""
-                ListView1.Items.Add(New ListViewItem(lvitem))
-                lvitem(0) = "安装包解压"
-                lvitem(1) = ""
-                ListView1.Items.Add(New ListViewItem(lvitem))
+                Me.Invoke(Sub()
+                              lvitem(0) = "安装包下载"
+                              lvitem(1) = ""
+                              ListView1.Items.Add(New ListViewItem(lvitem))
+                              lvitem(0) = "安装包解压"
+                              lvitem(1) = ""
+                              ListView1.Items.Add(New ListViewItem(lvitem))
+                          End Sub)
 
                 Me.Invoke(Sub()
                               Me.Show()
@@ -630,7 +634,9 @@ Public Class Form1
                     Me.Invoke(Sub()
                                   TextBox1.Text = TextBox1.Text & "请点击下一步开始更新......!" & vbCrLf
                               End Sub)
-                    Button1.Enabled = True '允许自动更新 
+                    Me.Invoke(Sub()
+                                  Button1.Enabled = True '允许自动更新 
+                              End Sub)
                 Else
                     Me.Invoke(Sub()
                                   TextBox1.Text = TextBox1.Text & "自动更新中......!" & vbCrLf

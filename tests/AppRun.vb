@@ -3,8 +3,9 @@
 Public Class AppRun
     Implements IDisposable
     Public ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "sysarex-" & Guid.NewGuid().ToString("N"))
-    Public ReadOnly Temp As String = Path.Combine(Dir, "tmp")
+    Public ReadOnly Temp As String = Path.Combine(Dir, "user temp")
     Private Proc As Process
+    Private ReadOnly Sleepers As New List(Of Process)
 
     Public Sub New(Optional upFileList As String = Nothing)
         Directory.CreateDirectory(Temp)
@@ -65,12 +66,22 @@ Public Class AppRun
         Bash("xdotool mousemove --window " & id & " 5 5 click 1")
     End Sub
 
+    ' Starts a copy of sleep under the name given: a process of that name that runs for a minute.
+    Public Function Sleeper(name As String) As Process
+        File.Copy("/bin/sleep", Path.Combine(Dir, name))
+        Sleeper = Process.Start(Path.Combine(Dir, name), "60")
+        Sleepers.Add(Sleeper)
+    End Function
+
     Public Function Ended() As Boolean
         Return Proc.WaitForExit(30000)
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Proc IsNot Nothing AndAlso Not Proc.HasExited Then Proc.Kill()
+        For Each p In Sleepers.Where(Function(s) Not s.HasExited)
+            p.Kill()
+        Next
         Directory.Delete(Dir, True)
     End Sub
 End Class

@@ -50,6 +50,8 @@ Public Class BranchTests
     <InlineData("1.1.1.2", "1.1.1.1", True)>
     <InlineData("1.1.1.1", "1.1.1.2", False)>
     <InlineData("1.1.1.1", "1.1.1.1", False)>
+    <InlineData("1.1", "1.1", False)>
+    <InlineData("1.1.0.1", "1.1", True)>
     Public Sub CompareValueIsTrueOnlyForNewerVersion(server As String, local As String, newer As Boolean)
         Assert.Equal(newer, New SysaRex.Form1().CompareValue(server, local))
     End Sub

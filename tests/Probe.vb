@@ -1,12 +1,14 @@
 ' Test helper: the test project is also a program. Copied beside SysaRex.exe and started there, it runs
-' SysaRex in its own process through SysaRex's own entry point, and answers each control name read on
-' standard input with that control of the main window: a ListView's rows, or any other's Enabled and Text;
+' SysaRex in its own process through SysaRex's own entry point, with cross-thread calls to controls
+' checked as under a debugger, and answers each control name read on standard input with that control
+' of the main window: a ListView's rows, or any other's Enabled and Text;
 ' "Close" closes the main window as its close box does.
 Module Probe
     <STAThread>
     Sub Main(args As String())
         Dim answering As New Threading.Thread(AddressOf Answer) With {.IsBackground = True}
         answering.Start()
+        Control.CheckForIllegalCrossThreadCalls = True
         GetType(SysaRex.Form1).Assembly.EntryPoint.Invoke(Nothing, New Object() {args})
     End Sub
 

@@ -29,18 +29,23 @@ Public Class UpdateTests
     <Fact>
     Public Sub AutomaticUpdateInstallsNewVersion()
         Using site As New Site(), run As New AppRun(Site.Installed(site.Port))
+            Dim entryPoint = run.Sleeper("SysaRexDemoApp"), otherProgram = run.Sleeper("SysaRexDemoAppOld")
             UpdateAutomatically(run)
             AssertInstalled(run)
             Assert.Null(run.Window("提示", 2))
+            Assert.True(entryPoint.HasExited)
+            Assert.False(otherProgram.HasExited)
         End Using
     End Sub
 
     <Fact>
     Public Sub ManualUpdateRunsThroughNextButton()
         Using site As New Site(), run As New AppRun(Site.Installed(site.Port))
+            Dim otherArchiver = run.Sleeper("Winrar")
             StartManualUpdate(run)
             Assert.Equal("True 完成", run.WaitFor("Button3", Function(s) s.StartsWith("True")))
             AssertInstalled(run)
+            Assert.False(otherArchiver.HasExited)
         End Using
     End Sub
 
