@@ -12,7 +12,7 @@ Public Class Form1
     Dim UpDateXmlCheck As New System.Xml.XmlDocument
     Dim Url As String = ""
     Dim TempPath As String = ""
-    Dim ba As Boolean
+    Dim downloadSucceeded As Boolean
     Dim jieya As Boolean
     Dim anzhuang As Boolean
     Dim uEnd
@@ -106,11 +106,11 @@ Public Class Form1
         DownUpdateFile = True
         Try
             FileStr = FileStr.Replace("\", "/")
-            Dim isok As WebRequest = System.Net.WebRequest.Create(Url & FileStr)
-            Dim isoks As WebResponse = isok.GetResponse()
-            totalLenght = isoks.ContentLength
+            Dim request As WebRequest = System.Net.WebRequest.Create(Url & FileStr)
+            Dim response As WebResponse = request.GetResponse()
+            totalLenght = response.ContentLength
             If totalLenght <= 0 Then
-                isoks.Close()
+                response.Close()
                 Me.Invoke(New EventHandler(AddressOf ListViewRef), RowIndex & "|失败", EventArgs.Empty)
                 DownUpdateFile = False
                 Exit Function
@@ -118,7 +118,7 @@ Public Class Form1
             Dim downloaded As Double = 0
             Me.Invoke(New EventHandler(AddressOf ProgressBarRef), 0, EventArgs.Empty)
             Me.Invoke(New EventHandler(AddressOf ProgressBarMax), CInt(totalLenght), EventArgs.Empty)
-            Dim r As Stream = isoks.GetResponseStream
+            Dim r As Stream = response.GetResponseStream
             Dim buff As StreamReader = New StreamReader(r)
             Dim b(totalLenght - 1) As Byte
             Dim sf As Integer = b.Length
@@ -155,7 +155,7 @@ Public Class Form1
     Public Sub UpdateComplete(ByVal sender As Object, ByVal e As EventArgs)
         UpDateXml.Load(TempPath & "UpFileList.xml")
         UpDateXmlCheck.Load(XmlFilePath)
-        If ba = True Then
+        If downloadSucceeded = True Then
             Me.Cursor = Cursors.Default
             Dim strBak As String = ""
             TextBox1.Text = TextBox1.Text & "下载成功，开始安装...!" & vbCrLf
@@ -211,15 +211,15 @@ Public Class Form1
                 TextBox1.Text = TextBox1.Text & "安装包丢失...!" & vbCrLf
                 Exit Sub
             End If
-            Dim sj As Integer = Shell("C:\Program Files\WinRar\Winrar.exe -ibck X " & Chr(34) & sourcePath & Chr(34) & " " & Chr(34) & objPath & Chr(34), AppWinStyle.Hide)
+            Dim pid As Integer = Shell("C:\Program Files\WinRar\Winrar.exe -ibck X " & Chr(34) & sourcePath & Chr(34) & " " & Chr(34) & objPath & Chr(34), AppWinStyle.Hide)
             Dim j As Integer = 0
-            While sj > 0
+            While pid > 0
                 If j < 99 Then
                     j = j + 1
                 End If
                 ProgressBar1.Value = Convert.ToInt32(ProgressBar1.Maximum * (j / 100.0))
                 Me.Invoke(New EventHandler(AddressOf ListViewRef), 1 & "|" & Convert.ToInt32(j / 100.0 * 100).ToString & "%", EventArgs.Empty)
-                If Array.IndexOf(Split(ProcessPidOnly("Winrar"), ";"), sj.ToString) < 0 Then '不含本次解压的进程 说明进程已结束
+                If Array.IndexOf(Split(ProcessPidOnly("Winrar"), ";"), pid.ToString) < 0 Then '不含本次解压的进程 说明进程已结束
                     ProgressBar1.Value = Convert.ToInt32(ProgressBar1.Maximum * (1.0))
                     Me.Invoke(New EventHandler(AddressOf ListViewRef), 1 & "|" & Convert.ToInt32(100.0).ToString & "%", EventArgs.Empty)
                     Exit While
@@ -398,7 +398,7 @@ Public Class Form1
 
             TextBox1.Text = ""
             Me.Button3.Enabled = False
-            ba = False
+            downloadSucceeded = False
             TempPath = Environment.GetEnvironmentVariable("Temp").ToString & "\"
             TextBox1.Text = "读取本地配置文件中......" & vbCrLf
             If Not FileTrue(XmlFilePath) Then
@@ -657,10 +657,10 @@ Public Class Form1
         Try
             '字符对比 
             UpDateXmlCheck.Load(XmlFilePath)
-            ba = True
+            downloadSucceeded = True
             If CompareValue(UpDateXml.SelectNodes("/AutoUpdater/Application/Version").Item(0).InnerText, UpDateXmlCheck.SelectNodes("/AutoUpdater/Application/Version").Item(0).InnerText) = True Then
                 If DownUpdateFile(UpDateXml.SelectNodes("/AutoUpdater/Application/FolderName").Item(0).InnerText, 0) = False Then
-                    ba = False
+                    downloadSucceeded = False
                 End If
             End If
             Me.Invoke(New EventHandler(AddressOf UpdateComplete), Me, EventArgs.Empty)
