@@ -27,9 +27,8 @@ Public Class Form1
 
     Public Function ProcessPidOnly(ByVal ProcessName As String) As String
         Dim ps As Process() = Process.GetProcessesByName(ProcessName)
-        Dim strPID As String = ""
         Dim stmp As String = ""
-        If ps.Length - 1 = 0 Then
+        If ps.Length = 1 Then
             stmp = ps(0).Id.ToString
         Else
             For i = 0 To ps.Length - 1
@@ -119,7 +118,6 @@ Public Class Form1
             Me.Invoke(New EventHandler(AddressOf ProgressBarRef), 0, EventArgs.Empty)
             Me.Invoke(New EventHandler(AddressOf ProgressBarMax), CInt(totalLenght), EventArgs.Empty)
             Dim r As Stream = response.GetResponseStream
-            Dim buff As StreamReader = New StreamReader(r)
             Dim b(totalLenght - 1) As Byte
             Dim sf As Integer = b.Length
             Dim k, total As Integer
@@ -144,7 +142,6 @@ Public Class Form1
             Dim objFSt As New FileStream(TempPath & FileStr, FileMode.OpenOrCreate, FileAccess.Write)
             objFSt.Write(b, 0, b.Length)
             r.Close()
-            buff.Close()
             objFSt.Close()
         Catch ex As System.Net.WebException
             Me.Invoke(New EventHandler(AddressOf ListViewRef), RowIndex & "|" & ex.Message, EventArgs.Empty)
@@ -218,10 +215,10 @@ Public Class Form1
                     j = j + 1
                 End If
                 ProgressBar1.Value = Convert.ToInt32(ProgressBar1.Maximum * (j / 100.0))
-                Me.Invoke(New EventHandler(AddressOf ListViewRef), 1 & "|" & Convert.ToInt32(j / 100.0 * 100).ToString & "%", EventArgs.Empty)
+                Me.Invoke(New EventHandler(AddressOf ListViewRef), 1 & "|" & j.ToString & "%", EventArgs.Empty)
                 If Array.IndexOf(Split(ProcessPidOnly("Winrar"), ";"), pid.ToString) < 0 Then '不含本次解压的进程 说明进程已结束
-                    ProgressBar1.Value = Convert.ToInt32(ProgressBar1.Maximum * (1.0))
-                    Me.Invoke(New EventHandler(AddressOf ListViewRef), 1 & "|" & Convert.ToInt32(100.0).ToString & "%", EventArgs.Empty)
+                    ProgressBar1.Value = ProgressBar1.Maximum
+                    Me.Invoke(New EventHandler(AddressOf ListViewRef), 1 & "|100%", EventArgs.Empty)
                     Exit While
                 End If
                 Thread.Sleep(100)
@@ -295,7 +292,7 @@ Public Class Form1
             Dim str As String() = Split(sender.ToString, "|")
             If str.Length > 1 Then
                 If Convert.ToInt32(str(0)) >= 0 Then
-                    ListView1.Items(CInt(str(0))).SubItems(1).Text = str(1).ToString
+                    ListView1.Items(CInt(str(0))).SubItems(1).Text = str(1)
                 End If
             End If
         Catch ex As Exception
@@ -359,17 +356,11 @@ Public Class Form1
                     If Not File.Exists(Application.StartupPath & "\CheckWeeks.txt") Then
                         System.IO.File.WriteAllText(Application.StartupPath & "\CheckWeeks.txt", "", System.Text.Encoding.UTF8) '输出txt
                     Else
-                        Dim xs As String = ""
-                        xs = System.IO.File.ReadAllText(Application.StartupPath & "\CheckWeeks.txt", System.Text.Encoding.UTF8)
+                        Dim xs As String = System.IO.File.ReadAllText(Application.StartupPath & "\CheckWeeks.txt", System.Text.Encoding.UTF8)
                         If xs <> "" Then '不为空
-                            Dim sz() As String
-                            sz = Split(xs, ",")
-                            Dim start = sz(0)
-                            Dim endd = sz(1)
-                            Dim starttime As DateTime
-                            Dim endTime As DateTime
-                            starttime = Convert.ToDateTime(start)
-                            endTime = Convert.ToDateTime(endd)
+                            Dim sz() As String = Split(xs, ",")
+                            Dim starttime As DateTime = Convert.ToDateTime(sz(0))
+                            Dim endTime As DateTime = Convert.ToDateTime(sz(1))
                             If Now.Date >= starttime And Now.Date <= endTime Then
                                 System.Environment.Exit(0)
                             End If
@@ -453,7 +444,6 @@ Public Class Form1
     End Sub
 
     Private Sub CheckUpdate()
-        Dim bool As Boolean = False
         If Arge.Length <= 1 Then
             Me.Invoke(Sub()
                           Me.Hide()
